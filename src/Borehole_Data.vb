@@ -969,13 +969,14 @@ Public Class Borehole_Data
 
 End Class
 
-Public Class BoreholeDataExtentions
+Public Module BoreholeDataExtentions
     ''' <summary>
     ''' Reports whether the reader's current result set has a column with this name, by
     ''' filtering the schema table's default view on ColumnName and counting the matches.
     ''' </summary>
-    Public Shared Function FieldExists(ByVal data_reader As System.Data.IDataReader, ByVal fieldName As String) As Boolean
+    <System.Runtime.CompilerServices.Extension()> _
+    Public Function FieldExists(ByVal data_reader As System.Data.IDataReader, ByVal fieldName As String) As Boolean
         data_reader.GetSchemaTable().DefaultView.RowFilter = String.Format("ColumnName= '{0}'", fieldName)
         Return (data_reader.GetSchemaTable().DefaultView.Count > 0)
     End Function
-End Class
+End Module
