@@ -1,5 +1,3 @@
-Imports Xunit
-
 Public Class TestParentTests
     <Fact>
     Public Sub Test_Parent_Builds_Eleven_Rows_Counting_From_Zero()
