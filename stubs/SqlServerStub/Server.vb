@@ -125,7 +125,7 @@ Public Class Server
         Const Name As String = "SqlServerStub"
         Dim writer As New TokenWriter
         ' ENVCHANGE type 7: the SQL collation, without which the client can't write strings.
-        writer.Bytes(&HE3, 8, 0, 7, 5, 9, 4, &HD0, 0, &H34, 0)
+        writer.Bytes(&HE3, 8, 0, 7, 5).Bytes(TokenWriter.Collation).Bytes(0)
         ' LOGINACK: interface 1, TDS 7.4 (big-endian), program name and version.
         writer.Bytes(&HAD).Int16(1 + 4 + 1 + Name.Length * 2 + 4).Bytes(1, &H74, 0, 0, 4).BVarChar(Name).Bytes(16, 0, 0, 0)
         Return writer.Done(&HFD, 0, 0, 0).ToArray()

@@ -4,6 +4,9 @@ Public Class TokenWriter
     Private ReadOnly _stream As New MemoryStream
     Private ReadOnly _writer As New BinaryWriter(_stream)
 
+    ''' <summary>The SQL collation of the server and its strings: LCID 0x0409, case-insensitive, sort id 52.</summary>
+    Public Shared ReadOnly Collation As Byte() = {9, 4, &HD0, 0, &H34}
+
     Public Function Bytes(ParamArray values As Byte()) As TokenWriter
         _writer.Write(values)
         Return Me
@@ -51,7 +54,7 @@ Public Class TokenWriter
                 Case SqlType.Float : Bytes(&H6D, 8)
                 Case SqlType.Bit : Bytes(&H68, 1)
                 Case SqlType.VarBinary : Bytes(&HA5, &HFF, &HFF)
-                Case Else : Bytes(&HE7).Int16(8000).Bytes(9, 4, &HD0, 0, &H34)
+                Case Else : Bytes(&HE7).Int16(8000).Bytes(Collation)
             End Select
             BVarChar(table.Columns(i))
         Next
