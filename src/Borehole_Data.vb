@@ -847,7 +847,7 @@ Public Class Borehole_Data
             ' If several assays start inside the same sub-interval, the last one in list order
             ' is kept and the others are not merged.
             For Each data2 As Assay_Item In _assay_data
-                If data2.Assay_From >= from And data2.Assay_From < _to Then
+                If CType(data2.Assay_From, Single) >= from And CType(data2.Assay_From, Single) < _to Then
                     _Type = True
                     assay_temp = False
                     Assays = data2
@@ -866,7 +866,7 @@ Public Class Borehole_Data
             _Type = False
 
             For Each data3 As Core_Item In _core_data
-                If data3.Core_From >= from And data3.Core_From < _to Then
+                If CType(data3.Core_From, Single) >= from And CType(data3.Core_From, Single) < _to Then
                     _Type = True
                     core_temp = False
                     Cores = data3
@@ -883,7 +883,7 @@ Public Class Borehole_Data
             _Type = False
 
             For Each data4 As Geology_Item In _geology_data
-                If data4.Geology_From >= from And data4.Geology_From < _to Then
+                If CType(data4.Geology_From, Single) >= from And CType(data4.Geology_From, Single) < _to Then
                     _Type = True
                     geology_temp = False
                     Geologys = data4
@@ -901,7 +901,7 @@ Public Class Borehole_Data
             _Type = False
 
             For Each data5 As Recovery_Item In _recovery_data
-                If data5.Recovery_From >= from And data5.Recovery_From < _to Then
+                If CType(data5.Recovery_From, Single) >= from And CType(data5.Recovery_From, Single) < _to Then
                     _Type = True
                     recovery_temp = False
                     Recoverys = data5
@@ -919,7 +919,7 @@ Public Class Borehole_Data
             _Type = False
 
             For Each data6 As Stratigraphy_Item In _stratigraphy_data
-                If data6.Strat_From >= from And data6.Strat_From < _to Then
+                If CType(data6.Strat_From, Single) >= from And CType(data6.Strat_From, Single) < _to Then
                     _Type = True
                     stratigraphy_temp = False
                     Stratigraphys = data6
@@ -933,11 +933,11 @@ Public Class Borehole_Data
                 stratigraphy_temp = True
             End If
 
-            ' The merge stops at the first sub-interval in which no record of any type starts,
-            ' and later boundaries add no rows. With core 0-10 and assay 2-3, the rows are 0-2
-            ' and 2-3, and 3-10 is never emitted.
+            ' A sub-interval in which no record of any type starts gives no row, and the merge
+            ' goes on to the next one. With core 0-10 and assay 2-3, the rows are 0-2 and 2-3,
+            ' since nothing starts in 3-10.
             If assay_temp And core_temp And geology_temp And recovery_temp And stratigraphy_temp Then
-                Exit For
+                Continue For
             Else
 
                 ' Header fields come from the first collar row. HasRows on the first result
