@@ -247,13 +247,12 @@ Public Class Sedimentological_Item
         If _picture Is Nothing Then
             _picture = New System.Drawing.Bitmap(200, 200)
         End If
-        ' The depth is split on the text of Merged_To rather than by arithmetic.
+        ' The metres are split on the text of Merged_To.
         If item.Merged_To.ToString.IndexOf(".") <> -1 Then
             ' Metres are the digits before the point, so 12.35 gives 12.
             _depth_to_base_m = Convert.ToInt32(item.Merged_To.ToString.Substring(0, item.Merged_To.ToString.IndexOf(".")))
-            ' Centimetres are the digits after the point of the fractional part, read as written
-            ' and not scaled. 12.35 gives 0.35, then "35", then 35, while 12.5 gives 5.
-            _depth_to_base_cm = CType((CDec(item.Merged_To) Mod 1).ToString.Substring((CDec(item.Merged_To) Mod 1).ToString.IndexOf(".") + 1), Integer)
+            ' Centimetres are the fractional part times 100: 12.35 gives 35 and 12.5 gives 50.
+            _depth_to_base_cm = CType((CDec(item.Merged_To) Mod 1) * 100, Integer)
         Else
             ' With no point the value is whole metres, and centimetres stay 0.
             _depth_to_base_m = Convert.ToInt32(item.Merged_To.ToString)
