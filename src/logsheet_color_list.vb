@@ -130,7 +130,9 @@ Public Class Mineral_Color_List
         Try
             con.Open()
         Catch e As Exception
-            ' A connection that cannot be opened is not reported, and the list stays empty.
+            ' A connection that cannot be opened is not reported: the list stays empty and
+            ' Get_Color returns Color.Empty.
+            _isEmpty = True
             Return
         End Try
         command = con.CreateCommand
@@ -139,9 +141,12 @@ Public Class Mineral_Color_List
         ' The procedure takes no parameters, and ranges for every mineral come back in one
         ' result set.
         command.CommandText = "[spGetColorRanges_Logsheet]"
-        data_reader = command.ExecuteReader
-        PopulateMembers(data_reader)
-        con.Close()
+        Try
+            data_reader = command.ExecuteReader
+            PopulateMembers(data_reader)
+        Finally
+            con.Close()
+        End Try
     End Sub
 
     Private Sub PopulateMembers(ByVal dr As SqlDataReader)
@@ -164,7 +169,8 @@ Public Class Mineral_Color_List
             If _isEmpty Then
                 Return Color.Empty
             End If
-            Dim min As Single = 0, min_index As Integer = 0, max As Single = 0, max_index As Integer = 0
+            ' An index of -1 means no range of this mineral has been seen.
+            Dim min As Single = 0, min_index As Integer = -1, max As Single = 0, max_index As Integer = -1
             For Each item As Mineral_Color In Me
                 If item.Mineral = Mineral And item.Value_End > max Then
                     max = item.Value_End
@@ -172,7 +178,7 @@ Public Class Mineral_Color_List
                     ' override Equals, so this is the item's own position.
                     max_index = Me.IndexOf(item)
                 End If
-                If item.Mineral = Mineral And (min = 0 Or item.Value_Start < min) Then
+                If item.Mineral = Mineral And (min_index = -1 Or item.Value_Start < min) Then
                     min = item.Value_Start
                     min_index = Me.IndexOf(item)
                 End If
@@ -185,12 +191,13 @@ Public Class Mineral_Color_List
             ' No range contained the value. Zero gives Transparent. A value below this
             ' mineral's lowest start takes that range's colour, and one above its highest end
             ' takes that range's colour. A value in a gap between ranges gives Transparent.
-            ' With 1-5 red and 5-10 blue, 0.5 gives red and 12 gives blue.
+            ' With 1-5 red and 5-10 blue, 0.5 gives red and 12 gives blue. A mineral with no
+            ' ranges gives Transparent.
             If value = 0 Then
                 Return System.Drawing.Color.Transparent
-            ElseIf value < min Then
+            ElseIf min_index <> -1 And value < min Then
                 Return Item(min_index).Color
-            ElseIf value > max Then
+            ElseIf max_index <> -1 And value > max Then
                 Return Item(max_index).Color
             Else
                 Return Color.Transparent
