@@ -315,7 +315,7 @@ Display_Property(False, Display_Type.None)> Public Property Blank() As Boolean
 
     ' Create a clone from an orriginal assay item
     Private Sub New(ByVal Orriginal_Assay_Item As Assay_Item)
-        ' Copies only the depth, reef and grade values. Unit of measure, page, rectangle and the
+        ' Copies only the depth, reef, grade and unit of measure values. Page, rectangle and the
         ' Cloned and Blank flags keep their defaults, and the field initializer gives the copy its
         ' own new guid rather than the original's.
         _assay_from = Orriginal_Assay_Item.Assay_From
@@ -327,6 +327,7 @@ Display_Property(False, Display_Type.None)> Public Property Blank() As Boolean
         _assay_gold = Orriginal_Assay_Item.Assay_Gold
         _assay_silver = Orriginal_Assay_Item.Assay_Silver
         _assay_uranium = Orriginal_Assay_Item.Assay_Uranium
+        _assay_uom = Orriginal_Assay_Item.Assay_UOM
     End Sub
 
     ' Create a clone from orriginal assay item

@@ -31,7 +31,7 @@ Public Class Borehole_Data
 
 #Region "Properties"
     ''' <summary>
-    ''' True only when the first result set had no rows.
+    ''' True when the connection could not be opened or the first result set had no rows.
     ''' </summary>
     Public ReadOnly Property IsEmpty
         Get
@@ -419,10 +419,11 @@ Public Class Borehole_Data
         ' Create the connection
         Dim objCN As SqlConnection = New SqlConnection(Database.Connection())
         ' If the connection cannot be opened, the constructor returns with all lists empty and
-        ' IsEmpty still False.
+        ' IsEmpty True.
         Try
             objCN.Open()
         Catch objException As Exception
+            _isEmpty = True
             Return  '  Unable to connect
         End Try
 
@@ -436,12 +437,14 @@ Public Class Borehole_Data
         ' the procedure as the string "0".
         objCMD.Parameters.AddWithValue("@DEBUG", "0")
 
-        'Retrieve data from database
-        dtr = objCMD.ExecuteReader()
+        Try
+            'Retrieve data from database
+            dtr = objCMD.ExecuteReader()
 
-        PopulateMembers(dtr)
-
-        objCN.Close()
+            PopulateMembers(dtr)
+        Finally
+            objCN.Close()
+        End Try
 
     End Sub
 
@@ -564,7 +567,7 @@ Public Class Borehole_Data
             ' A single survey row with an empty Depth and a zero Dip is treated as a
             ' placeholder. Survey_Length then reports 0, although the row stays in
             ' Survey_Data.
-            If surveyrows = 1 And _survey_data(0).Depth = "" And _survey_data(0).Dip = 0 Then
+            If surveyrows = 1 AndAlso _survey_data(0).Depth = "" And _survey_data(0).Dip = 0 Then
                 _survey_length = 0
             Else
                 _survey_length = surveyrows

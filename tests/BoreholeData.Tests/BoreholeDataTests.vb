@@ -9,7 +9,7 @@ Public Class BoreholeDataTests
         Write("Stratigraphy", "Borehole_Id|Strat_From|Strat_To|Stratigraphy", "H1|0|6|Elsburg")
         Write("Recovery", "Borehole_Id|Recovery_From|Recovery_To", "H1|0|5.5")
         Write("Geology", "Borehole_Id|Geology_From|Geology_To|Lithology", "H1|0|2|Shale", "H1|2|6|Sandstone")
-        Write("Assay", "Borehole_Id|Assay_From|Assay_To|Silver|Gold|Copper|Uranium", "H1|2|3|1|2|3|4")
+        Write("Assay", "Borehole_Id|Assay_From|Assay_To|Silver|Gold|Copper|Uranium|UOM", "H1|2|3|1|2|3|4|g/t")
         Write("Survey", "Borehole_Id|Depth|Dip", "H1|0|-90", "H1|10|-89.5", "H2|0|-80")
         Dim hole As New Borehole_Data("H1")
 
@@ -23,6 +23,7 @@ Public Class BoreholeDataTests
         Assert.Equal({"Shale", "Sandstone"}, hole.Geology_Data.Select(Function(g) g.Geology_Lithology))
         Assert.Equal(6.0, hole.Geology_Length)
         Assert.Equal(1.0, hole.Assay_Length)
+        Assert.Equal("2g/t", Assay_Item.Clone(hole.Assay_Data.Single()).Assay_Gold_String)
         Assert.Equal({"0", "10"}, hole.Survey_Data.Select(Function(s) s.Depth))
         Assert.Equal(2, hole.Survey_Length)
     End Sub
