@@ -31,12 +31,14 @@ Public Class Lithology_Image_List : Inherits List(Of Lithology_Image)
         sql_command.CommandType = CommandType.StoredProcedure
         sql_command.CommandText = "[spGetLithologyImages_Logsheet]"
 
-        Dim dr As SqlDataReader = sql_command.ExecuteReader()
+        Try
+            Dim dr As SqlDataReader = sql_command.ExecuteReader()
 
-        ' The reader needs the connection open, so rows are read before Close.
-        Call PopulateMembers(dr)
-
-        conn.Close()
+            ' The reader needs the connection open, so rows are read before Close.
+            Call PopulateMembers(dr)
+        Finally
+            conn.Close()
+        End Try
 
     End Sub
 

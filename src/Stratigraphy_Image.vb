@@ -50,10 +50,11 @@ Public Class Stratigraphy_Image
             _stratigraphy_image = Nothing
         Else
             ' Passing Nothing as the buffer returns the field length, so the array holds
-            ' exactly that many bytes. The image must be column ordinal 1, whatever the column
-            ' names are.
-            Dim Data(data_reader.GetBytes(1, 0, Nothing, 0, Integer.MaxValue) - 1) As Byte
-            data_reader.GetBytes(1, 0, Data, 0, Data.Length)
+            ' exactly that many bytes. The image is read from the Stratigraphy_Image column,
+            ' wherever it stands.
+            Dim column As Integer = data_reader.GetOrdinal("Stratigraphy_Image")
+            Dim Data(data_reader.GetBytes(column, 0, Nothing, 0, Integer.MaxValue) - 1) As Byte
+            data_reader.GetBytes(column, 0, Data, 0, Data.Length)
             ' The stream is left open because the image keeps reading from it for its whole
             ' lifetime.
             Dim MS As New MemoryStream(Data)

@@ -37,11 +37,13 @@ Public Class Stratigraphy_Image_List
 
         cmd.CommandText = "[spGetStratigraphyImages_Logsheet]"
 
-        Dim dr As SqlDataReader = cmd.ExecuteReader()
+        Try
+            Dim dr As SqlDataReader = cmd.ExecuteReader()
 
-        PopulateMembers(dr)
-
-        con.Close()
+            PopulateMembers(dr)
+        Finally
+            con.Close()
+        End Try
     End Sub
 
     Private Sub PopulateMembers(ByVal dr As SqlDataReader)
