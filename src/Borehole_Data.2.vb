@@ -48,15 +48,17 @@ Public Class Borehole_ID_List
         sqlCmd1.CommandType = CommandType.StoredProcedure
         sqlCmd1.CommandText = "spGetBoreHoleIDList_Logsheet"
 
-        'Populate the sql Data Reader.
-        sqlDr1 = sqlCmd1.ExecuteReader
+        Try
+            'Populate the sql Data Reader.
+            sqlDr1 = sqlCmd1.ExecuteReader
 
-        ' The members must be read before conn.Close below, because a SqlDataReader reads through
-        ' its open connection.
-        PopulateMembers(sqlDr1)
-
-        'close connection
-        conn.Close()
+            ' The members must be read before conn.Close below, because a SqlDataReader reads
+            ' through its open connection.
+            PopulateMembers(sqlDr1)
+        Finally
+            'close connection
+            conn.Close()
+        End Try
 
 
     End Sub

@@ -95,13 +95,14 @@ Public Class Test_Class
         End If
 
         ' A missing or null Var_5 sets it to Nothing, so rows loaded from a reader may have no
-        ' DataSet.
+        ' DataSet. Otherwise the column holds the DataSet as the XML that DataSet.GetXml writes.
         If Not data_reader.FieldExists("Var_5") Then
             _var_5 = Nothing
         ElseIf data_reader.Item("Var_5") Is DBNull.Value Then
             _var_5 = Nothing
         Else
-            _var_5 = data_reader.Item("Var_5")
+            _var_5 = New DataSet
+            _var_5.ReadXml(New IO.StringReader(data_reader.Item("Var_5")))
         End If
     End Sub
 
