@@ -12,7 +12,7 @@ Public Class Section_Type
     ''' <summary>
     ''' Returns the GraphType given to the constructor, or None when it was omitted.
     ''' </summary>
-    Public ReadOnly Property b() As Graph_Type
+    Public ReadOnly Property Graph_Type() As Graph_Type
         Get
             Return _graph_type
         End Get
