@@ -724,38 +724,6 @@ Public Class Borehole_Data
             Return
         End If
 
-        Dim max As Integer = 0
-
-        If _assay_length > max Then
-            max = _assay_length
-        End If
-
-        If _core_length > max Then
-            max = _core_length
-        End If
-
-        If _geology_length > max Then
-            max = _geology_length
-        End If
-
-        If _recovery_length > max Then
-            max = _recovery_length
-        End If
-
-        If _strat_length > max Then
-            max = _strat_length
-        End If
-
-        Dim assay_index As Integer = 0
-        Dim core_index As Integer = 0
-        Dim geology_index As Integer = 0
-        Dim recovery_index As Integer = 0
-        Dim stratigraphy_index As Integer = 0
-
-        Dim survey_index As Integer = 0
-
-        Dim update_type As Boolean = True
-
         Dim assay_temp As Boolean = False
         Dim core_temp As Boolean = False
         Dim geology_temp As Boolean = False
@@ -825,11 +793,11 @@ Public Class Borehole_Data
         list.Sort()
 
 
-        Dim Assays As Assay_Item
-        Dim Cores As Core_Item
-        Dim Geologys As Geology_Item
-        Dim Recoverys As Recovery_Item
-        Dim Stratigraphys As Stratigraphy_Item
+        Dim assay As Assay_Item
+        Dim core As Core_Item
+        Dim geology As Geology_Item
+        Dim recovery As Recovery_Item
+        Dim stratigraphy As Stratigraphy_Item
 
         ' Each pair of neighbouring boundaries forms one sub-interval of the profile. A record
         ' is attached only to the sub-interval that contains its From depth, so a long
@@ -845,94 +813,94 @@ Public Class Borehole_Data
             ' Each lookup scans the list, so this loop grows with the square of the number of
             ' boundaries.
             Dim _to As Single = list.Item(list.IndexOf(interval) + 1)
-            Dim _Type As Boolean = False
+            Dim found As Boolean = False
 
             ' If several assays start inside the same sub-interval, the last one in list order
             ' is kept and the others are not merged.
-            For Each data2 As Assay_Item In _assay_data
-                If CType(data2.Assay_From, Single) >= from And CType(data2.Assay_From, Single) < _to Then
-                    _Type = True
+            For Each data As Assay_Item In _assay_data
+                If CType(data.Assay_From, Single) >= from And CType(data.Assay_From, Single) < _to Then
+                    found = True
                     assay_temp = False
-                    Assays = data2
+                    assay = data
 
                 End If
             Next
 
 
-            If Not _Type Then
+            If Not found Then
                 ' A type with no record starting in this sub-interval gets an empty item, so
                 ' every merged row carries all five parts.
-                Assays = New Assay_Item
+                assay = New Assay_Item
                 assay_temp = True
             End If
 
-            _Type = False
+            found = False
 
-            For Each data3 As Core_Item In _core_data
-                If CType(data3.Core_From, Single) >= from And CType(data3.Core_From, Single) < _to Then
-                    _Type = True
+            For Each data As Core_Item In _core_data
+                If CType(data.Core_From, Single) >= from And CType(data.Core_From, Single) < _to Then
+                    found = True
                     core_temp = False
-                    Cores = data3
+                    core = data
 
                 End If
             Next
 
 
-            If Not _Type Then
-                Cores = New Core_Item
+            If Not found Then
+                core = New Core_Item
                 core_temp = True
             End If
 
-            _Type = False
+            found = False
 
-            For Each data4 As Geology_Item In _geology_data
-                If CType(data4.Geology_From, Single) >= from And CType(data4.Geology_From, Single) < _to Then
-                    _Type = True
+            For Each data As Geology_Item In _geology_data
+                If CType(data.Geology_From, Single) >= from And CType(data.Geology_From, Single) < _to Then
+                    found = True
                     geology_temp = False
-                    Geologys = data4
+                    geology = data
 
                 End If
             Next
 
 
-            If Not _Type Then
-                Geologys = New Geology_Item
+            If Not found Then
+                geology = New Geology_Item
                 geology_temp = True
             End If
 
 
-            _Type = False
+            found = False
 
-            For Each data5 As Recovery_Item In _recovery_data
-                If CType(data5.Recovery_From, Single) >= from And CType(data5.Recovery_From, Single) < _to Then
-                    _Type = True
+            For Each data As Recovery_Item In _recovery_data
+                If CType(data.Recovery_From, Single) >= from And CType(data.Recovery_From, Single) < _to Then
+                    found = True
                     recovery_temp = False
-                    Recoverys = data5
+                    recovery = data
 
                 End If
             Next
 
 
-            If Not _Type Then
-                Recoverys = New Recovery_Item
+            If Not found Then
+                recovery = New Recovery_Item
                 recovery_temp = True
             End If
 
 
-            _Type = False
+            found = False
 
-            For Each data6 As Stratigraphy_Item In _stratigraphy_data
-                If CType(data6.Strat_From, Single) >= from And CType(data6.Strat_From, Single) < _to Then
-                    _Type = True
+            For Each data As Stratigraphy_Item In _stratigraphy_data
+                If CType(data.Strat_From, Single) >= from And CType(data.Strat_From, Single) < _to Then
+                    found = True
                     stratigraphy_temp = False
-                    Stratigraphys = data6
+                    stratigraphy = data
 
                 End If
             Next
 
 
-            If Not _Type Then
-                Stratigraphys = New Stratigraphy_Item
+            If Not found Then
+                stratigraphy = New Stratigraphy_Item
                 stratigraphy_temp = True
             End If
 
@@ -955,12 +923,11 @@ Public Class Borehole_Data
                                                       _borehole_data.Item(0).Farm, _
                                                       _borehole_data.Item(0).Drilling_Company, _
                                                       _borehole_data.Item(0).Logged_By, _
-                                                      Assays, _
-                                                      Cores, _
-                                                      Geologys, _
-                                                      Recoverys, _
-                                                      Stratigraphys))
-                update_type = False
+                                                      assay, _
+                                                      core, _
+                                                      geology, _
+                                                      recovery, _
+                                                      stratigraphy))
                 _merged_length += 1
             End If
         Next
