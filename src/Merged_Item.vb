@@ -4,7 +4,7 @@ Imports System.Drawing
 ''' One depth interval of a drill hole, merged from the assay, core, geology, recovery and
 ''' stratigraphy items plus hole-level data. The Display_Property and Section_Type attributes on
 ''' each property decide whether and how that value appears on a report page. Fields without a
-''' public property (_section, _white_space, _margin) are never read or written by the shown code.
+''' public property (_section, _white_space, _margin) are never read or written by this class.
 ''' </summary>
 Public Class Merged_Item
 
