@@ -678,34 +678,24 @@ Public Class Borehole_Data
                 End If
 
             Case "Assay"
-                Dim AssayDataItem As Assay_Item
                 For i As Integer = index To Assay_Data.Count - 1
-                    AssayDataItem = Assay_Data.Item(i)
-                    AssayDataItem.Page += 1
+                    Assay_Data.Item(i).Page += 1
                 Next
             Case "Core"
-                Dim CoreDataItem As Core_Item
                 For i As Integer = index To Core_Data.Count - 1
-                    CoreDataItem = Core_Data.Item(i)
-                    CoreDataItem.Page += 1
+                    Core_Data.Item(i).Page += 1
                 Next
             Case "Geology"
-                Dim GeologyDataItem As Geology_Item
                 For i As Integer = index To Geology_Data.Count - 1
-                    GeologyDataItem = Geology_Data.Item(i)
-                    GeologyDataItem.Page += 1
+                    Geology_Data.Item(i).Page += 1
                 Next
             Case "Recovery"
-                Dim RecoveryDataItem As Recovery_Item
                 For i As Integer = index To Recovery_Data.Count - 1
-                    RecoveryDataItem = Recovery_Data.Item(i)
-                    RecoveryDataItem.Page += 1
+                    Recovery_Data.Item(i).Page += 1
                 Next
             Case "Stratigraphy"
-                Dim StratigraphyDataItem As Stratigraphy_Item
                 For i As Integer = index To Stratigraphy_Data.Count - 1
-                    StratigraphyDataItem = Stratigraphy_Data.Item(i)
-                    StratigraphyDataItem.Page += 1
+                    Stratigraphy_Data.Item(i).Page += 1
                 Next
         End Select
     End Sub
