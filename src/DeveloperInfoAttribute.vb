@@ -5,19 +5,19 @@
 Public Class DeveloperInfoAttribute
     Inherits Attribute
 
-    Dim _Description As String
-    Dim _name As String
+    Dim _notes As String
+    Dim _author As String
     Dim _lastChanged As String
 
 #Region "Properties"
     Public ReadOnly Property Notes() As String
         Get
-            Return _Description
+            Return _notes
         End Get
     End Property
     Public ReadOnly Property Author() As String
         Get
-            Return _name
+            Return _author
         End Get
     End Property
     ''' <summary>
@@ -34,8 +34,8 @@ Public Class DeveloperInfoAttribute
 #End Region
 
     Public Sub New(ByVal author As String, ByVal notes As String)
-        _name = author
-        _Description = notes
+        _author = author
+        _notes = notes
 
     End Sub
 End Class
