@@ -47,14 +47,14 @@ Public Class Lithology_Image
             _lithology_image = Nothing
         Else
             ' With a Nothing buffer, GetBytes returns the field's total length. VB arrays take
-            ' an upper bound, hence the -1: 1200 bytes gives b(1199), which holds 1200.
+            ' an upper bound, hence the -1: 1200 bytes gives bytes(1199), which holds 1200.
             Dim column As Integer = data_reader.GetOrdinal("Lithology_Image")
-            Dim b(CInt(data_reader.GetBytes(column, 0, Nothing, 0, Int32.MaxValue) - 1)) As Byte
-            data_reader.GetBytes(column, 0, b, 0, b.Length)
+            Dim bytes(CInt(data_reader.GetBytes(column, 0, Nothing, 0, Int32.MaxValue) - 1)) As Byte
+            data_reader.GetBytes(column, 0, bytes, 0, bytes.Length)
 
             ' Image.FromStream needs its stream open for as long as the image is used, so the
             ' stream is not disposed here.
-            Dim data_stream As New IO.MemoryStream(b)
+            Dim data_stream As New IO.MemoryStream(bytes)
 
             _lithology_image = Drawing.Image.FromStream(data_stream)
         End If
